@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Namespace My.Resources
+Namespace My
 
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _

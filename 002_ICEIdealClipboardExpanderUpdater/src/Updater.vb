@@ -85,7 +85,7 @@ Public Class Updater
 
         ' Grundeinstellung des Updaters mit Blick auf eine Updatesituation auf die aktuelle Version 2.0 des ICE
 
-        homepage = My.Resources.Homepage
+        homepage = If(Environment.GetEnvironmentVariable("ICE_UPDATER_HOMEPAGE"), My.Resources.Homepage)
         updateSeite = homepage & My.Resources.UpdateSeite
         setupURLP = homepage & "/Download/V 2/PartialUpdate/" & setupFileNameP
         setupURLS = homepage & "/Download/V 2/" & setupFileNameS

@@ -366,9 +366,9 @@ Public Class Updater
                 Dim options As Shell32.Folder = shell.NameSpace(tmpDirExtract)
                 options.CopyHere(files.Items(), 4)
                 ' COM-Objekte freigeben
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(options)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(files)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(shell)
+                If System.Runtime.InteropServices.Marshal.IsComObject(options) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(options)
+                If System.Runtime.InteropServices.Marshal.IsComObject(files) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(files)
+                If System.Runtime.InteropServices.Marshal.IsComObject(shell) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(shell)
                 Ausgabe(My.Resources.Entpacken & " " & My.Resources.Erfolgreich, True, True)
             Catch ex As Exception
                 Ausgabe(My.Resources.FehlerBeim & " " & My.Resources.Entpacken & " " & My.Resources.PartiellesUpdatePaket & "!" & vbCrLf &

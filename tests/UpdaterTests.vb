@@ -40,9 +40,9 @@ Public Class UpdaterTests
         Return Path.GetFullPath(GetType(UpdaterTests).Assembly.GetCustomAttributes(Of AssemblyMetadataAttribute)().First(Function(a) a.Key = key).Value)
     End Function
 
-    ' Starts the server stand-in and the updater, waits (at most a minute) until the updater has
-    ' closed itself or its log ends with the closing line, then ends it. Returns the log.
-    Private Function RunUpdater(versionFile As String, culture As String, closingLine As String, Optional ByRef stayedOpen As Boolean = False) As String
+    ' Starts the server stand-in and the updater, waits (at most a minute, or the given seconds) until the
+    ' updater has closed itself or its log ends with the closing line, then ends it. Returns the log.
+    Private Function RunUpdater(versionFile As String, culture As String, closingLine As String, Optional ByRef stayedOpen As Boolean = False, Optional seconds As Integer = 60) As String
         IO.File.WriteAllText(Path.Combine(served, "Version.txt"), versionFile)
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
@@ -64,13 +64,13 @@ Public Class UpdaterTests
         start.EnvironmentVariables("TMPDIR") = temp
         Dim log As String = Path.Combine(app, "ICEIdealClipboardExpanderUpdater - Updater.log")
         Using updater As Process = Process.Start(start)
-            Dim deadline As Date = Now.AddMinutes(1)
+            Dim deadline As Date = Now.AddSeconds(seconds)
             Do Until updater.WaitForExit(300) OrElse Now > deadline OrElse (IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).TrimEnd().EndsWith(closingLine))
             Loop
             stayedOpen = Not updater.HasExited
             If stayedOpen Then updater.Kill()
         End Using
-        Return IO.File.ReadAllText(log).TrimEnd()
+        Return If(IO.File.Exists(log), IO.File.ReadAllText(log).TrimEnd(), "")
     End Function
 
     <Fact>
@@ -81,6 +81,14 @@ Public Class UpdaterTests
         Assert.Contains("Update kind: ""Partial update""", log)
         Assert.Contains("Neither ""Programm.zip"" nor ""ICE - Ideal Clipboard Expander_Setup.exe"" available online" & vbCrLf & "The update was cancelled.", log)
         Assert.EndsWith("Update of ICE completed with errors!", log)
+        Assert.True(stayedOpen)
+    End Sub
+
+    <Fact>
+    Public Sub LogThatCannotBeSavedDoesNotCrashTheUpdater()
+        Directory.CreateDirectory(Path.Combine(app, "ICEIdealClipboardExpanderUpdater - Updater.log"))
+        Dim stayedOpen As Boolean
+        RunUpdater("2.1.0.0|True|Faster expanding.", "en-US", "", stayedOpen, 15)
         Assert.True(stayedOpen)
     End Sub
 

@@ -158,9 +158,10 @@ Public Class Updater
         Try
             Dim sr As Stream = CType(CType(WebRequest.Create(updateSeite), HttpWebRequest).GetResponse, HttpWebResponse).GetResponseStream
             Dim reader As StreamReader = New StreamReader(sr)
-            Dim datei As String = reader.ReadToEnd
-            reader.Close()
-            sr.Close()
+            Dim datei As String
+            Using reader
+                datei = reader.ReadToEnd
+            End Using
             reader = Nothing
             sr = Nothing
             Dim VersionsInfos() As String
@@ -188,9 +189,9 @@ Public Class Updater
                 End Select
                 sr = CType(CType(WebRequest.Create(AlteInfoSeite), HttpWebRequest).GetResponse, HttpWebResponse).GetResponseStream
                 reader = New StreamReader(sr)
-                FeaturesBugFixes = reader.ReadToEnd
-                reader.Close()
-                sr.Close()
+                Using reader
+                    FeaturesBugFixes = reader.ReadToEnd
+                End Using
                 reader = Nothing
                 sr = Nothing
             End If
@@ -303,7 +304,14 @@ Public Class Updater
             Ausgabe(My.Resources.UpdateICE & " " & My.Resources.MitFehlernAbgeschlossen & "!", True)
         End If
 
-        File.WriteAllText(filePath, txb_Aufgaben.Text, Encoding.UTF8)
+        Try
+            File.WriteAllText(filePath, txb_Aufgaben.Text, Encoding.UTF8)
+        Catch ex As Exception
+            Ausgabe(My.Resources.FehlerBeimSpeichern & "!" & vbCrLf &
+                    My.Resources.Grund & ":" & vbCrLf &
+                    """" & ex.Message & """", True, True)
+            fehler = True
+        End Try
 
         ' Updater schliessen
         If autoSchliessen AndAlso Not (fehler) Then

@@ -370,12 +370,12 @@ Public Class Updater
             Try
 
                 Dim shell As New Shell32.Shell()
-                Dim files As Shell32.Folder = shell.NameSpace(setupFileP)
-                Dim options As Shell32.Folder = shell.NameSpace(tmpDirExtract)
-                options.CopyHere(files.Items(), 4)
+                Dim zipFolder As Shell32.Folder = shell.NameSpace(setupFileP)
+                Dim targetFolder As Shell32.Folder = shell.NameSpace(tmpDirExtract)
+                targetFolder.CopyHere(zipFolder.Items(), 4)
                 ' COM-Objekte freigeben
-                If System.Runtime.InteropServices.Marshal.IsComObject(options) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(options)
-                If System.Runtime.InteropServices.Marshal.IsComObject(files) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(files)
+                If System.Runtime.InteropServices.Marshal.IsComObject(targetFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(targetFolder)
+                If System.Runtime.InteropServices.Marshal.IsComObject(zipFolder) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(zipFolder)
                 If System.Runtime.InteropServices.Marshal.IsComObject(shell) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(shell)
                 Ausgabe(My.Resources.Entpacken & " " & My.Resources.Erfolgreich, True, True)
             Catch ex As Exception

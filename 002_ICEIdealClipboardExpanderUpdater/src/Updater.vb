@@ -40,7 +40,7 @@ Public Class Updater
 
     Private Sub Update_Installieren_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Lese Kommandozeilenargumente und setzte die Variablen entsprechen
-        Dim arguments() As String = Environment.GetCommandLineArgs.ToArray
+        Dim arguments() As String = Environment.GetCommandLineArgs
         Dim currentUICulture As String = currentCulture.ToString
         ' Ein Argument ist immer der Pfad und Dateiname der Updater.exe, daher müssen beginnend ab zwei Argumenten deren Werte in die benötigten Variablen übertragen werden
         Select Case arguments.Length
